@@ -124,8 +124,8 @@ namespace GESDES.Datos.GesDesPD
             {
                 // Only rows whose CVEENTDES is below 1000000 are counted here; higher key ranges
                 // are handled by GetUltNroDespRecuperado and GetUltNroDespNoOficial. With no
-                // matching rows max() is NULL and Convert.ToInt32 gives 0; the 1 fallback applies
-                // only when the query fails.
+                // matching rows max() is NULL, which Convert.ToInt32 rejects, so the 1 fallback
+                // applies then as well as when the query fails.
                 return Convert.ToInt32(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select max(CVEENTPRO) from tblentdes where CVEENTDES<1000000"));
             }
             catch
@@ -161,7 +161,7 @@ namespace GESDES.Datos.GesDesPD
         {
             try
             {
-                // The next key is the current maximum plus one, so an empty table gives 0 + 1 = 1.
+                // The next key is the current maximum plus one; an empty table gives the fallback 1.
                 // Two callers reading at the same time get the same number.
                 return Convert.ToInt32(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select max(CVEENTPFA) from TBLENTPFA")) + 1;
             }
@@ -175,7 +175,7 @@ namespace GESDES.Datos.GesDesPD
             try
             {
                 // The maximum invoice number is taken only within the given AUTDOSFAC; an empty
-                // result gives 0, the same as the fallback on error.
+                // result fails the conversion and gives the fallback 0, as an error does.
                 return Convert.ToInt32(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select max(NUMFACPFA) from tblentpfa where AUTDOSFAC=?AUTDOSFAC", new MySqlParameter("?AUTDOSFAC", AUTDOSFAC)));
             }
             catch
@@ -196,7 +196,7 @@ namespace GESDES.Datos.GesDesPD
                     // A missing row converts to DateTime.MinValue, which is what the check below
                     // uses to mean "no later invoice". Example: a later invoice dated the 10th
                     // with fecFactura on the 12th gives -2 days and fails.
-                    DateTime fecMayorFac = Convert.ToDateTime(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select fecentpfa from tblentpfa where numfacpfa> " + numFactura + " and autdosfac=?numAutorizacion order by numfacpfa desc limit 1", new MySqlParameter("?numAutorizacion", numAutorizacion)));
+                    DateTime fecMayorFac = Convert.ToDateTime(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select fecentpfa from tblentpfa where numfacpfa> " + numFactura + " and autdosfac=?numAutorizacion order by numfacpfa asc limit 1", new MySqlParameter("?numAutorizacion", numAutorizacion)));
                     if (fecMayorFac != DateTime.MinValue)
                     {
                         TimeSpan resta;
@@ -250,7 +250,7 @@ namespace GESDES.Datos.GesDesPD
         }
         public int GetUltNroPago()
         {
-            // An empty table gives 0 (NULL converted); only a query failure gives 1.
+            // An empty table gives NULL, which Convert.ToInt32 rejects, so it gives 1 like a query failure.
             try { return Convert.ToInt32(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select max(CVEENTPAG) from tblentpag")); }
             catch { return 1; }
         }
@@ -466,8 +466,8 @@ namespace GESDES.Datos.GesDesPD
         {
             try
             {
-                // Keys above 2000000 form their own range; 2000000 is the starting point if the
-                // query fails, while an empty range gives 0.
+                // Keys above 2000000 form their own range; 2000000 is the starting point when the
+                // range is empty (NULL fails the conversion) or the query fails.
                 return Convert.ToInt32(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select max(CVEENTDES) from tblentdes where cveentdes>2000000"));
             }
             catch
@@ -502,8 +502,8 @@ namespace GESDES.Datos.GesDesPD
         {
             try
             {
-                // Counts only the range between 1000000 and 2000000, exclusive; a query failure
-                // gives 1000000, while an empty range gives 0.
+                // Counts only the range between 1000000 and 2000000, exclusive; an empty range
+                // (NULL fails the conversion) or a query failure gives 1000000.
                 return Convert.ToInt32(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select max(CVEENTDES) from tblentdes where cveentdes>1000000 and cveentdes<2000000"));
             }
             catch

@@ -2,9 +2,7 @@ using System;
 using System.Data;
 using System.Data.OleDb;
 using MySql.Data.MySqlClient;
-using Torrano.GESDES.Datos;
 using System.Data.SqlClient;
-using Torrano.GESDES.Diccionarios;
 using GESDES.Datos;
 using GESDES.Utils;
 

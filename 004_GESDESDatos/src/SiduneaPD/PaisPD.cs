@@ -2,13 +2,9 @@ using System;
 using System.Data;
 using System.Data.OleDb;
 using MySql.Data.MySqlClient;
-using Torrano.GESDES.Datos;
 using System.Data.SqlClient;
-using Torrano.GESDES.Diccionarios;
 using GESDES.Datos;
 using GESDES.Utils;
-using Torrano.LocalCaching;
-using Torrano.Adaptadores.ADO;
 
 namespace GESDES.Datos.SiduneaPD
 {
@@ -85,7 +81,7 @@ namespace GESDES.Datos.SiduneaPD
         {
             try
             {
-                return "";
+                return Convert.ToString(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "SELECT CveTblPai FROM TblPaiLst WHERE DesTblPai = ?DesTblPai", new MySqlParameter("?DesTblPai", DescPais)));
             }
             catch
             {
