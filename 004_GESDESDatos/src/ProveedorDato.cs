@@ -35,7 +35,15 @@ namespace GESDES.Datos
             Actualizacion = actualizacion;
             ConstruirAdaptadorDato(id, cmdSeleccion);
             DataSet = new DataSet();
-            AdaptadorDato.Fill(DataSet);
+            try
+            {
+                AdaptadorDato.Fill(DataSet);
+            }
+            catch (Exception e)
+            {
+                // A load that fails leaves DataSet empty and its error in Exception.
+                Exception = e;
+            }
         }
 
         public string CadenaConexion { get; set; }

@@ -88,7 +88,7 @@ namespace GESDES.Sidunea
             {
                 // noDespacho is a row position in the table, not the negative CveEntDes key.
                 EsquemaBD.TblEntDesRow row = (EsquemaBD.TblEntDesRow)(this.ds.TblEntDes.Rows[noDespacho]);
-                if (row.IsImpDa1DesNull()) { return ""; } else { return row.ImpDa1Des; }
+                if (row.IsImpNomDesNull()) { return ""; } else { return row.ImpNomDes; }
             }
             catch(Exception e) { return "Error : "+(e.InnerException ?? e).Message.ToString(); }
         }

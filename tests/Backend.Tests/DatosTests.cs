@@ -18,9 +18,11 @@ namespace Backend.Tests
         internal static readonly string Gesdes = ConfigurationManager.ConnectionStrings["GESDES"].ConnectionString;
         private readonly ConSistemaPD sistema = new ConSistemaPD(Gesdes);
 
-        public DatosTests()
+        public DatosTests() { Limpiar(); }
+
+        internal static void Limpiar()
         {
-            foreach (var tabla in new[] { "TBLCONSIS", "tblentdes", "tblentimp", "TBLENTPFA", "TblAcuLst", "TblAduLst", "TblPaiLst", "TblTpoPol" })
+            foreach (var tabla in new[] { "TBLCONSIS", "tblentdes", "tblentimp", "TBLENTPFA", "TblAcuLst", "TblAduLst", "TblPaiLst", "TblTpoPol", "TblEntAra" })
                 Sql("DELETE FROM " + tabla);
         }
 
