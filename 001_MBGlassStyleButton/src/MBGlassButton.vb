@@ -267,16 +267,16 @@ Public Class MBGlassButton
 
             ' Top left corner
             path.AddArc(CSng(x), CSng(y), _
-                            CSng(x + CInt(radius(0))), _
-                            CSng(y + CInt(radius(0))), 180, 90)
+                            CSng(radius(0)), _
+                            CSng(radius(0)), 180, 90)
 
             ' Roof line
             path.AddLine(CSng(x + CInt(radius(0))), CSng(y), CSng(x + width - CInt(radius(1))), CSng(y))
 
             ' Top right corner
             path.AddArc(CSng(x + width - CInt(radius(1))), CSng(y), _
-                            CSng(x + width - 1), _
-                            CSng(y + CInt(radius(1))), 270, 90)
+                            CSng(radius(1)), _
+                            CSng(radius(1)), 270, 90)
 
         Else
 
@@ -290,8 +290,8 @@ Public Class MBGlassButton
             ' Bottom right corner
             path.AddArc(CSng(x + width - CInt(radius(2))), _
                             CSng(y + height - CInt(radius(2))), _
-                            CSng(x + width - 1), _
-                            CSng(y + height - 1), 0, 90)
+                            CSng(radius(2)), _
+                            CSng(radius(2)), 0, 90)
 
             ' Bottom line
             path.AddLine(CSng(x + width - CInt(radius(2))), _
@@ -300,8 +300,8 @@ Public Class MBGlassButton
 
             ' Bottom left corner
             path.AddArc(CSng(x), CSng(y + height - CInt(radius(3))), _
-                        CSng(x + CInt(radius(3))), _
-                        CSng(y + height - 1), 90, 90)
+                        CSng(radius(3)), _
+                        CSng(radius(3)), 90, 90)
 
         Else
 

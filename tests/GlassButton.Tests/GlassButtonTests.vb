@@ -17,10 +17,10 @@ Public Class GlassButtonTests
         .cColorFill = Color.Red, .cColorBorder = Color.Blue}
 
     ''' <summary>A pixel of the left edge, where only the border and fill layers lie.</summary>
-    Private Function Edge() As Color
+    Private Function Edge(Optional ByVal y As Integer = 10) As Color
         Using picture As New Bitmap(button.Width, button.Height)
             button.DrawToBitmap(picture, New Rectangle(0, 0, button.Width, button.Height))
-            Return picture.GetPixel(1, 10)
+            Return picture.GetPixel(1, y)
         End Using
     End Function
 
@@ -49,6 +49,9 @@ Public Class GlassButtonTests
     <Fact>
     Public Sub PaintsFillOverBorderWithTheirAlphasAndTheTextColour()
         AssertLayers(Color.Red, 120, Color.Blue, 130, Edge())
+        For y = 24 To 33
+            AssertLayers(Color.Red, 120, Color.Blue, 130, Edge(y))
+        Next
         button.cAlphaFill = 200
         button.cColorFill = Color.Lime
         AssertLayers(Color.Lime, 200, Color.Blue, 130, Edge())
