@@ -76,6 +76,7 @@ namespace GESDES.Datos
         /// <summary>Saves the changes made to the table of DataSet.</summary>
         public virtual void GuardarDatos()
         {
+            // The builder attaches itself to the adapter and makes its commands from the select.
             new MySqlCommandBuilder(AdaptadorDato);
             AdaptadorDato.Update(DataSet.Tables[Tabla]);
         }
