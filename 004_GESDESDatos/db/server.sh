@@ -22,7 +22,10 @@ start)
   sql gesdes <"$here/gesdes.sql"
   ;;
 stop)
-  [ -f "$dir/pid" ] && kill "$(cat "$dir/pid")" && while [ -f "$dir/pid" ]; do sleep 1; done
+  if [ -f "$dir/pid" ]; then
+    kill "$(cat "$dir/pid")"
+    while [ -f "$dir/pid" ]; do sleep 1; done
+  fi
   ;;
 *)
   echo "usage: $0 start|stop" >&2
