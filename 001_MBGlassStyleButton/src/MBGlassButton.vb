@@ -177,13 +177,13 @@ Public Class MBGlassButton
         e.Graphics.Clear(Color.Transparent)
 
         ' Generate new picture
-        bodyY = CInt(e.ClipRectangle.Y + (e.ClipRectangle.Height / 2))
-        shineY = e.ClipRectangle.Y
-        ' For a clip height of 40 at Y 0, the body starts at 20 and is 20 high, while the shine
+        bodyY = CInt(Me.ClientRectangle.Y + (Me.ClientRectangle.Height / 2))
+        shineY = Me.ClientRectangle.Y
+        ' For a client height of 40 at Y 0, the body starts at 20 and is 20 high, while the shine
         ' starts at 0 and is 22 high, so the halves overlap by 2 pixels. CInt rounds halves to
         ' even, so a height of 41 gives 20, not 21.
-        bodyHeight = CInt(e.ClipRectangle.Height / 2)
-        shineHeight = CInt(e.ClipRectangle.Height / 2 + 2)
+        bodyHeight = CInt(Me.ClientRectangle.Height / 2)
+        shineHeight = CInt(Me.ClientRectangle.Height / 2 + 2)
 
         borderBrush = New SolidBrush(_cBorder)
         fillBrush = New SolidBrush(_cFill)
@@ -191,17 +191,17 @@ Public Class MBGlassButton
         ' Each half gets the border colour first and then the fill on the same shape, so the two
         ' translucent layers add up. The gradients go on top.
         DrawRoundRectangle(e.Graphics, borderBrush, 1, bodyY + 1, _
-                            e.ClipRectangle.Width - 2, bodyHeight - 2, borderRadius)
+                            Me.ClientRectangle.Width - 2, bodyHeight - 2, borderRadius)
 
         DrawRoundRectangle(e.Graphics, borderBrush, 1, shineY + 1, _
-                              e.ClipRectangle.Width - 2, shineHeight - 2, borderRadius)
+                              Me.ClientRectangle.Width - 2, shineHeight - 2, borderRadius)
 
         DrawRoundRectangle(e.Graphics, fillBrush, 1, bodyY + 1, _
-                               e.ClipRectangle.Width - 2, bodyHeight - 2, _
+                               Me.ClientRectangle.Width - 2, bodyHeight - 2, _
                               borderRadius)
 
         DrawRoundRectangle(e.Graphics, fillBrush, 1, shineY + 1, _
-                              e.ClipRectangle.Width - 2, shineHeight - 2, _
+                              Me.ClientRectangle.Width - 2, shineHeight - 2, _
                              borderRadius)
 
         Dim gradientBody As LinearGradientBrush
@@ -210,25 +210,29 @@ Public Class MBGlassButton
         ' The body highlight fades from clear at the top to 70 alpha white at the bottom. The
         ' shine runs the other way from 80 alpha, giving the glossy upper half.
         gradientBody = New LinearGradientBrush( _
-                                   New Point(e.ClipRectangle.X, bodyY + 2), _
-                                   New Point(e.ClipRectangle.X, bodyY + bodyHeight - 1), _
+                                   New Point(Me.ClientRectangle.X, bodyY + 2), _
+                                   New Point(Me.ClientRectangle.X, bodyY + bodyHeight - 1), _
                                    Color.FromArgb(0, 255, 255, 255), _
                                    Color.FromArgb(70, 255, 255, 255))
 
         gradientShine = New LinearGradientBrush( _
-                                        New Point(e.ClipRectangle.X, shineY + 2), _
-                                        New Point(e.ClipRectangle.X, shineY + shineHeight - 2), _
+                                        New Point(Me.ClientRectangle.X, shineY + 2), _
+                                        New Point(Me.ClientRectangle.X, shineY + shineHeight - 2), _
                                          Color.FromArgb(80, 255, 255, 255), _
                                          Color.FromArgb(0, 255, 255, 255))
 
         ' The gradients are inset one pixel further on each side than the colour layers.
         DrawRoundRectangle(e.Graphics, gradientBody, 2, bodyY + 1, _
-                               e.ClipRectangle.Width - 4, bodyHeight - 2, _
+                               Me.ClientRectangle.Width - 4, bodyHeight - 2, _
                                borderRadius)
 
         DrawRoundRectangle(e.Graphics, gradientShine, 2, shineY + 1, _
-                               e.ClipRectangle.Width - 4, shineHeight - 2, _
+                               Me.ClientRectangle.Width - 4, shineHeight - 2, _
                                borderRadius)
+        borderBrush.Dispose()
+        fillBrush.Dispose()
+        gradientBody.Dispose()
+        gradientShine.Dispose()
 
 
         ' Draw text
@@ -240,10 +244,13 @@ Public Class MBGlassButton
 
         ' With both alignments set to Center, the given point is the centre of the text, here the
         ' middle of the button.
-        e.Graphics.DrawString(Me.Text, _
-                                    Me.Font, New SolidBrush(Me.ForeColor), _
-                                    CSng(e.ClipRectangle.Width / 2), CSng(e.ClipRectangle.Height / 2), _
+        Using textBrush As New SolidBrush(Me.ForeColor)
+            e.Graphics.DrawString(Me.Text, _
+                                    Me.Font, textBrush, _
+                                    CSng(Me.ClientRectangle.Width / 2), CSng(Me.ClientRectangle.Height / 2), _
                                     format)
+        End Using
+        format.Dispose()
 
     End Sub
 
@@ -313,6 +320,7 @@ Public Class MBGlassButton
 
         ' Path closed automatically
         g.FillPath(brush, path)
+        path.Dispose()
     End Sub
 
 

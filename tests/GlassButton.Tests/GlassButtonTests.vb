@@ -11,6 +11,14 @@ Public Class GlassButtonTests
             Dim args As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
             If down Then OnMouseDown(args) Else OnMouseUp(args)
         End Sub
+
+        ''' <summary>Paints only the given part of the button into the picture, as a partial repaint does.</summary>
+        Public Sub PaintPart(ByVal picture As Bitmap, ByVal part As Rectangle)
+            Using g = Graphics.FromImage(picture)
+                g.SetClip(part)
+                OnPaint(New PaintEventArgs(g, part))
+            End Using
+        End Sub
     End Class
 
     Private ReadOnly button As New HoverButton With {.Width = 120, .Height = 40, .Text = "",
@@ -66,6 +74,21 @@ Public Class GlassButtonTests
         button.cColorText = Color.White
         Assert.True(HasTextIn(Color.White))
         Assert.False(HasTextIn(Color.Black))
+    End Sub
+
+    <Fact>
+    Public Sub APartialRepaintDrawsItsPartAsTheWholePaintDoes()
+        button.Text = "WWW"
+        Dim part As New Rectangle(10, 15, 60, 20)
+        Using whole As New Bitmap(button.Width, button.Height), strip As New Bitmap(button.Width, button.Height)
+            button.PaintPart(whole, button.ClientRectangle)
+            button.PaintPart(strip, part)
+            For x = part.Left To part.Right - 1
+                For y = part.Top To part.Bottom - 1
+                    Assert.Equal(whole.GetPixel(x, y).ToArgb(), strip.GetPixel(x, y).ToArgb())
+                Next
+            Next
+        End Using
     End Sub
 
     <Fact>
