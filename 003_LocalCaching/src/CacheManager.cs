@@ -66,29 +66,34 @@ namespace LocalCaching
 
         public DataSet retrieveDataset(string name, string paramhash, Type MyType)
         {
-            // Reads happen without the lock; a parallel store can replace the file after the row
-            // is found.
-            DSContent masterIndex = GetContentDataset();
-            var type = MyType.GetConstructor(Type.EmptyTypes);
-            var target = (DataSet)type.Invoke(null);
-            var finfo = FindContentRecord(masterIndex, name, paramhash);
-            if (finfo != null)
-            {
-                // When no entry is found, the empty instance of MyType is returned, not null.
-                if (target == null) target = new DataSet();
-                target.ReadXml(finfo.FileName);
+            // The index and the file are read under the lock, so a parallel store can't replace
+            // the file after the row is found.
+            lock (sIndexLock) {
+                DSContent masterIndex = GetContentDataset();
+                var type = MyType.GetConstructor(Type.EmptyTypes);
+                DataSet target = null;
+                var finfo = FindContentRecord(masterIndex, name, paramhash);
+                if (finfo != null)
+                {
+                    // When no entry is found, null is returned.
+                    target = (DataSet)type.Invoke(null);
+                    if (target == null) target = new DataSet();
+                    target.ReadXml(finfo.FileName);
+                }
+                return target;
             }
-            return target;
         }
 
         public FileStream retrieveStream(string name, string paramhash)
         {
-            DSContent masterIndex = GetContentDataset();
-            FileStream resultStream = null;
-            var finfo = FindContentRecord(masterIndex, name, paramhash);
-            // Null means no entry; FileShare.Read lets other readers open the same file.
-            if (finfo != null) resultStream = new FileStream(finfo.FileName, FileMode.Open, FileAccess.Read, FileShare.Read);
-            return resultStream;
+            lock (sIndexLock) {
+                DSContent masterIndex = GetContentDataset();
+                FileStream resultStream = null;
+                var finfo = FindContentRecord(masterIndex, name, paramhash);
+                // Null means no entry; FileShare.Read lets other readers open the same file.
+                if (finfo != null) resultStream = new FileStream(finfo.FileName, FileMode.Open, FileAccess.Read, FileShare.Read);
+                return resultStream;
+            }
         }
 
         public void storeDataset(string name, string paramhash, DateAndVersion freshness, DataSet mydata)
@@ -99,18 +104,18 @@ namespace LocalCaching
             var hits = 0;
             lock (sIndexLock) {
                 masterIndex = GetContentDataset();
+                // The data is written first and under the lock, so a reader never finds a row
+                // whose file is not whole, and a failed write leaves the index as it was.
+                fName = GenerateFileName(name);
+                mydata.WriteXml(fName, XmlWriteMode.WriteSchema);
                 finfo = FindContentRecord(masterIndex, name, paramhash);
                 if (finfo != null) { hits = finfo.HitCount; PurgeFile(finfo.FileName); finfo.Delete(); }
-                fName = GenerateFileName(name);
                 // The old file is deleted and its row removed before the new row is added, so one
                 // name/hash pair never has two rows; the hit count carries over to the
                 // replacement.
                 finfo = masterIndex.Content.AddContentRow(name, paramhash, freshness.Timestamp, freshness.Version, fName, hits);
                 PersistContent(masterIndex);
             }
-            // The data is written after the lock is released, so a reader can find the new row
-            // before the file holds the full XML.
-            mydata.WriteXml(fName, XmlWriteMode.WriteSchema);
         }
 
         public FileStream getStoreStream(string name, string paramhash, DateAndVersion freshness)
@@ -128,18 +133,23 @@ namespace LocalCaching
                 // CreateNew relies on the GUID in the name to be unique; the stream is opened
                 // before the row is added, so a failure here leaves the index untouched.
                 resultStream = new FileStream(fname, FileMode.CreateNew, FileAccess.Write, FileShare.None);
-                finfo = masterIndex.Content.AddContentRow(name, paramhash, freshness.Timestamp, freshness.Version, fname, hits);
-                PersistContent(masterIndex);
+                try
+                {
+                    finfo = masterIndex.Content.AddContentRow(name, paramhash, freshness.Timestamp, freshness.Version, fname, hits);
+                    PersistContent(masterIndex);
+                }
+                catch { resultStream.Dispose(); throw; } // the caller gets no stream to close
             }
             return resultStream;
         }
 
-        public DataSet RetrieveCacheIndex() { return GetContentDataset(); }
+        public DataSet RetrieveCacheIndex() { lock (sIndexLock) return GetContentDataset(); }
 
         public StringCollection ListParams(string name)
         {
             var result = new StringCollection();
-            var masterIndex = GetContentDataset();
+            DSContent masterIndex;
+            lock (sIndexLock) masterIndex = GetContentDataset();
             var view = new DataView { Table = masterIndex.Content, RowFilter = "Name = '" + EscapeFilterValue(name) + "'" };
             for (var i = 0; i < view.Count; i++) result.Add(((DSContent.ContentRow)view[i].Row).ParamHash);
             view.Dispose();
@@ -150,17 +160,18 @@ namespace LocalCaching
         {
             var content = new DSContent();
             // An index file is created empty on first use, so later reads always find one where
-            // the folder is writable.
+            // the folder is writable. An index that is there but can't be read (locked, or cut
+            // short) throws, so that no caller takes it for empty and writes an empty one over it.
             var cx = mCacheFullPath + "ContentIndex.xml";
+            var indexFile = new FileInfo(cx);
             try
             {
                 var dir = new DirectoryInfo(mCacheFullPath);
                 if (!dir.Exists) dir.Create();
-                var indexFile = new FileInfo(cx);
-                if (indexFile.Exists) content.ReadXml(cx);
-                else content.WriteXml(cx);
+                if (!indexFile.Exists) content.WriteXml(cx);
             }
             catch { } // could be read-only location
+            if (indexFile.Exists) content.ReadXml(cx);
             return content;
         }
 

@@ -1,6 +1,8 @@
 using System;
 using System.Data;
 using System.IO;
+using System.Threading.Tasks;
+using System.Xml;
 using LocalCaching;
 using Xunit;
 
@@ -36,9 +38,29 @@ namespace Backend.Tests
             Store("aduanas", "p1", "1", DateTime.Now);
             var back = cache.retrieveDataset("aduanas", "p1", typeof(DataSet));
             Assert.Equal("aduanasp1", back.Tables["TblAduLst"].Rows[0]["DESTBLADU"]);
-            var missing = cache.retrieveDataset("aduanas", "p2", typeof(DSContent));
-            Assert.IsType<DSContent>(missing);
-            Assert.Equal(0, ((DSContent)missing).Content.Rows.Count);
+            Assert.IsType<DSContent>(cache.retrieveDataset("aduanas", "p1", typeof(DSContent)));
+            Assert.Null(cache.retrieveDataset("aduanas", "p2", typeof(DSContent)));
+        }
+
+        [Fact]
+        public void ReadsWhileTheEntryIsStoredAgainFindItWhole()
+        {
+            Store("aduanas", "p", "1", DateTime.Now);
+            var writer = Task.Run(() => { for (var i = 0; i < 200; i++) Store("aduanas", "p", "1", DateTime.Now); });
+            for (var i = 0; i < 200; i++)
+                Assert.Equal("aduanasp", cache.retrieveDataset("aduanas", "p", typeof(DataSet)).Tables[0].Rows[0][0]);
+            writer.Wait();
+        }
+
+        [Fact]
+        public void AnIndexCutShortIsNeitherTakenForEmptyNorWrittenOver()
+        {
+            Store("aduanas", "p", "1", DateTime.Now);
+            var index = folder + "ContentIndex.xml";
+            var cut = File.ReadAllText(index).Substring(0, 60);
+            File.WriteAllText(index, cut);
+            Assert.Throws<XmlException>(() => Store("paises", "p", "1", DateTime.Now));
+            Assert.Equal(cut, File.ReadAllText(index));
         }
 
         [Fact]
