@@ -24,8 +24,8 @@ namespace GESDES.Sidunea
                 int NoDespacho = 0;
                 string Linea;
 
-                sr = new StreamReader(rutaArchivo);
-
+                // The using closes the file also when a line fails to parse.
+                using (sr = new StreamReader(rutaArchivo))
                 while ((Linea = sr.ReadLine()) != null)
                 {
                     // The array is resized before the key is decremented, so its length always
