@@ -71,11 +71,11 @@ namespace LocalCaching
             lock (sIndexLock) {
                 DSContent masterIndex = GetContentDataset();
                 var type = MyType.GetConstructor(Type.EmptyTypes);
+                // When no entry is found, null is returned.
                 DataSet target = null;
                 var finfo = FindContentRecord(masterIndex, name, paramhash);
                 if (finfo != null)
                 {
-                    // When no entry is found, null is returned.
                     target = (DataSet)type.Invoke(null);
                     if (target == null) target = new DataSet();
                     target.ReadXml(finfo.FileName);
