@@ -9,22 +9,21 @@ namespace GESDES.Sidunea
         public static string[] DatosPartida(string partida)
         {
             ArancelPD lArancelPD = new ArancelPD(Config.GetSiduneaCadenaConexion(), partida, "");
-            string[] j;
+            string[] datos;
             // Any exception from the lookup is swallowed and treated as not found.
             try
             {
-                j = lArancelPD.recuperarDato();
+                datos = lArancelPD.recuperarDato();
             }
             catch
             {
-                j = null;
+                datos = null;
             }
             // Both a failed lookup and an empty result come back as null, so callers test only for
             // null.
-            if ((j == null || j.Length == 0))
+            if (datos == null || datos.Length == 0)
                 return null;
-                
-                    return j;
+            return datos;
         }
 
     }

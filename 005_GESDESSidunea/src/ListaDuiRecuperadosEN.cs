@@ -41,7 +41,6 @@ namespace GESDES.Sidunea
                     NoDespacho--;
                     RecuperarDatosListado(Linea, NoDespacho);
                 }
-                sr.Close();
             }
             catch (Exception Ex)
             {
@@ -52,7 +51,7 @@ namespace GESDES.Sidunea
         private void RecuperarDatosListado(string datosDui, int NoDespacho)
         {
             char sep = '\0';
-            string[] sep2 = new string[5];
+            string[] sep2;
             // Fields are separated by the NUL character, not by spaces or tabs. The line must have
             // at least 11 fields.
             string[] arr = datosDui.Split(sep);
@@ -90,7 +89,7 @@ namespace GESDES.Sidunea
                 EsquemaBD.TblEntDesRow row = (EsquemaBD.TblEntDesRow)(this.ds.TblEntDes.Rows[noDespacho]);
                 if (row.IsImpNomDesNull()) { return ""; } else { return row.ImpNomDes; }
             }
-            catch(Exception e) { return "Error : "+(e.InnerException ?? e).Message.ToString(); }
+            catch(Exception e) { return "Error : "+(e.InnerException ?? e).Message; }
         }
 
         public string NitImportador(int noDespacho)
