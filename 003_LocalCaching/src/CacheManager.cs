@@ -70,14 +70,13 @@ namespace LocalCaching
             // the file after the row is found.
             lock (sIndexLock) {
                 DSContent masterIndex = GetContentDataset();
-                var type = MyType.GetConstructor(Type.EmptyTypes);
+                var constructor = MyType.GetConstructor(Type.EmptyTypes);
                 // When no entry is found, null is returned.
                 DataSet target = null;
                 var finfo = FindContentRecord(masterIndex, name, paramhash);
                 if (finfo != null)
                 {
-                    target = (DataSet)type.Invoke(null);
-                    if (target == null) target = new DataSet();
+                    target = (DataSet)constructor.Invoke(null);
                     target.ReadXml(finfo.FileName);
                 }
                 return target;
@@ -113,7 +112,7 @@ namespace LocalCaching
                 // The old file is deleted and its row removed before the new row is added, so one
                 // name/hash pair never has two rows; the hit count carries over to the
                 // replacement.
-                finfo = masterIndex.Content.AddContentRow(name, paramhash, freshness.Timestamp, freshness.Version, fName, hits);
+                masterIndex.Content.AddContentRow(name, paramhash, freshness.Timestamp, freshness.Version, fName, hits);
                 PersistContent(masterIndex);
             }
         }
@@ -135,7 +134,7 @@ namespace LocalCaching
                 resultStream = new FileStream(fname, FileMode.CreateNew, FileAccess.Write, FileShare.None);
                 try
                 {
-                    finfo = masterIndex.Content.AddContentRow(name, paramhash, freshness.Timestamp, freshness.Version, fname, hits);
+                    masterIndex.Content.AddContentRow(name, paramhash, freshness.Timestamp, freshness.Version, fname, hits);
                     PersistContent(masterIndex);
                 }
                 catch { resultStream.Dispose(); throw; } // the caller gets no stream to close
