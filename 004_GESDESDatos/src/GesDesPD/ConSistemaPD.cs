@@ -192,32 +192,30 @@ namespace GESDES.Datos.GesDesPD
         {
             try
             {
+                // A missing row converts to DateTime.MinValue, which is what the check below
+                // uses to mean "no later invoice". Example: a later invoice dated the 10th
+                // with fecFactura on the 12th gives -2 days and fails.
+                DateTime fecMayorFac = Convert.ToDateTime(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select fecentpfa from tblentpfa where numfacpfa> " + numFactura + " and autdosfac=?numAutorizacion order by numfacpfa asc limit 1", new MySqlParameter("?numAutorizacion", numAutorizacion)));
+                if (fecMayorFac != DateTime.MinValue)
                 {
-                    // A missing row converts to DateTime.MinValue, which is what the check below
-                    // uses to mean "no later invoice". Example: a later invoice dated the 10th
-                    // with fecFactura on the 12th gives -2 days and fails.
-                    DateTime fecMayorFac = Convert.ToDateTime(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select fecentpfa from tblentpfa where numfacpfa> " + numFactura + " and autdosfac=?numAutorizacion order by numfacpfa asc limit 1", new MySqlParameter("?numAutorizacion", numAutorizacion)));
-                    if (fecMayorFac != DateTime.MinValue)
-                    {
-                        TimeSpan resta;
-                        resta = (fecMayorFac - fecFactura);
-                        // Only whole days are compared, so same-day dates always pass.
-                        if (resta.Days < 0)
-                            return false; //Error en la fecha de la factura
-                    }
-                    // Orders descending, so the earlier invoice found is the highest number below
-                    // numFactura, i.e. the closest earlier neighbour.
-                    DateTime fecMenorFac = Convert.ToDateTime(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select fecentpfa from tblentpfa where numfacpfa< " + numFactura + " and autdosfac=?numAutorizacion order by numfacpfa desc limit 1", new MySqlParameter("?numAutorizacion", numAutorizacion)));
-                    if (fecMenorFac == DateTime.MinValue)
-                        return true;
-                    TimeSpan result;
-                    result = (fecMenorFac - fecFactura);
-                    // Example: an earlier invoice dated the 15th with fecFactura on the 12th gives
-                    // 3 days and is rejected.
-                    if (result.Days > 0)
+                    TimeSpan resta;
+                    resta = (fecMayorFac - fecFactura);
+                    // Only whole days are compared, so same-day dates always pass.
+                    if (resta.Days < 0)
                         return false; //Error en la fecha de la factura
-                    return true;
                 }
+                // Orders descending, so the earlier invoice found is the highest number below
+                // numFactura, i.e. the closest earlier neighbour.
+                DateTime fecMenorFac = Convert.ToDateTime(MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select fecentpfa from tblentpfa where numfacpfa< " + numFactura + " and autdosfac=?numAutorizacion order by numfacpfa desc limit 1", new MySqlParameter("?numAutorizacion", numAutorizacion)));
+                if (fecMenorFac == DateTime.MinValue)
+                    return true;
+                TimeSpan result;
+                result = (fecMenorFac - fecFactura);
+                // Example: an earlier invoice dated the 15th with fecFactura on the 12th gives
+                // 3 days and is rejected.
+                if (result.Days > 0)
+                    return false; //Error en la fecha de la factura
+                return true;
             }
             catch
             {
@@ -303,8 +301,7 @@ namespace GESDES.Datos.GesDesPD
         {
             try
             {
-                DataSet dSet = new DataSet();
-                dSet = MySqlHelper.ExecuteDataset(CadenaConexion, CommandType.Text, "SELECT CveConSis,CarConSis FROM tblconsis where CveConSis like 'EMIDOC%'");
+                DataSet dSet = MySqlHelper.ExecuteDataset(CadenaConexion, CommandType.Text, "SELECT CveConSis,CarConSis FROM tblconsis where CveConSis like 'EMIDOC%'");
                 // ExecuteDataset names its first table "Table"; rows are every setting whose key
                 // starts with EMIDOC.
                 return dSet.Tables["Table"];
@@ -365,7 +362,7 @@ namespace GESDES.Datos.GesDesPD
                 // Update-then-insert upsert: when the update touches no row, the key is inserted.
                 // MySQL can report 0 affected rows when the value is unchanged, in which case a
                 // second row with the same key is inserted unless the table enforces a unique key.
-                int i = Convert.ToInt32(MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set carconsis = ?valor WHERE CVECONSIS='MARSINDATO' ", new MySqlParameter("?valor", valor)));
+                int i = MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set carconsis = ?valor WHERE CVECONSIS='MARSINDATO' ", new MySqlParameter("?valor", valor));
                 if (i <= 0)
                 {
                     MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "insert into TBLCONSIS set CVECONSIS='MARSINDATO', carconsis = ?valor", new MySqlParameter("?valor", valor));
@@ -392,7 +389,7 @@ namespace GESDES.Datos.GesDesPD
         {
             try
             {
-                int i = Convert.ToInt32(MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set carconsis = ?valor WHERE CVECONSIS='MODSINDATO' ", new MySqlParameter("?valor", valor)));
+                int i = MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set carconsis = ?valor WHERE CVECONSIS='MODSINDATO' ", new MySqlParameter("?valor", valor));
                 if (i <= 0)
                 {
                     MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "insert into TBLCONSIS set CVECONSIS='MODSINDATO', carconsis = ?valor", new MySqlParameter("?valor", valor));
@@ -419,7 +416,7 @@ namespace GESDES.Datos.GesDesPD
         {
             try
             {
-                int i = Convert.ToInt32(MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set carconsis = ?valor WHERE CVECONSIS='TIPSINDATO' ", new MySqlParameter("?valor", valor)));
+                int i = MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set carconsis = ?valor WHERE CVECONSIS='TIPSINDATO' ", new MySqlParameter("?valor", valor));
                 if (i <= 0)
                 {
                     MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "insert into TBLCONSIS set CVECONSIS='TIPSINDATO', carconsis = ?valor", new MySqlParameter("?valor", valor));
@@ -449,7 +446,7 @@ namespace GESDES.Datos.GesDesPD
             {
                 // Same update-then-insert pattern as SetMARSINDATO, with the key built from i.
                 string strSQL = "update TBLCONSIS set carconsis = ?valor WHERE CVECONSIS='DESCOMCNF" + i + "' ";
-                int res = Convert.ToInt32(MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, strSQL, new MySqlParameter("?valor", valor)));
+                int res = MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, strSQL, new MySqlParameter("?valor", valor));
                 if (res <= 0)
                 {
                     strSQL = "insert into TBLCONSIS set CVECONSIS='DESCOMCNF" + i + "' , carconsis = ?valor";
@@ -520,7 +517,7 @@ namespace GESDES.Datos.GesDesPD
                 // returns null through the catch. A missing row gives null directly.
                 imagen = (byte[])MySqlHelper.ExecuteScalar(CadenaConexion, CommandType.Text, "select BLBCONSIS from TBLCONSIS WHERE CVECONSIS='LOGAGEDES' ");
             }
-            catch(Exception e)
+            catch
             {
                 return null;
             }
@@ -537,7 +534,7 @@ namespace GESDES.Datos.GesDesPD
                     // bytes that are not a readable image give null.
                     bImage = (Bitmap)Bitmap.FromStream(stream, true); 
                 }
-                catch(Exception ex)
+                catch
                 {
                     return null;
                 }
@@ -599,7 +596,7 @@ namespace GESDES.Datos.GesDesPD
                 else valorConcep = 0;
                 // valorConcep is always 0 or 1, so concatenating it into the SQL yields only those
                 // two literals.
-                int i = Convert.ToInt32(MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + valorConcep + " WHERE CVECONSIS='MOSCONFAC'"));
+                int i = MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + valorConcep + " WHERE CVECONSIS='MOSCONFAC'");
                 if (i <= 0)
                 {
                     MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "insert into TBLCONSIS set CVECONSIS='MOSCONFAC',INTCONSIS = " +valorConcep);
@@ -629,7 +626,7 @@ namespace GESDES.Datos.GesDesPD
                 int valorConcep = 0;
                 if (valor == true) valorConcep = 1;
                 else valorConcep = 0;
-                int i = Convert.ToInt32(MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + valorConcep + " WHERE CVECONSIS='MOSCONPLA' "));
+                int i = MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + valorConcep + " WHERE CVECONSIS='MOSCONPLA' ");
                 if (i <= 0)
                 {
                     MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "insert into TBLCONSIS set CVECONSIS='MOSCONPLA',INTCONSIS = " + valorConcep);
@@ -646,7 +643,7 @@ namespace GESDES.Datos.GesDesPD
             try
             {
                 // codConcepto is an int, so the concatenated text is always a plain number.
-                int i = Convert.ToInt32(MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + codConcepto + " WHERE CVECONSIS='CODCONCEPTOTFAC'"));
+                int i = MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + codConcepto + " WHERE CVECONSIS='CODCONCEPTOTFAC'");
                 if (i <= 0)
                 {
                     MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "insert into TBLCONSIS set CVECONSIS='CODCONCEPTOTFAC',INTCONSIS = " + codConcepto);
@@ -701,7 +698,7 @@ namespace GESDES.Datos.GesDesPD
                 int valorConcep = 0;
                 if (valor == true) valorConcep = 1;
                 else valorConcep = 0;
-                int i = Convert.ToInt32(MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + valorConcep + " WHERE CVECONSIS='NUMFATURAS' "));
+                int i = MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + valorConcep + " WHERE CVECONSIS='NUMFATURAS' ");
                 if (i <= 0)
                 {
                     MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "insert into TBLCONSIS set CVECONSIS='NUMFATURAS',INTCONSIS = " + valorConcep);
@@ -717,10 +714,9 @@ namespace GESDES.Datos.GesDesPD
         {
             try
             {
-                DataSet dSet = new DataSet();
                 // Lists only the invoice columns not in this exclusion list; adding a fixed column
                 // to TBLENTPFA means adding it here too, or it shows up as configurable.
-                dSet = MySqlHelper.ExecuteDataset(CadenaConexion, CommandType.Text, "SHOW COLUMNS FROM TBLENTPFA WHERE FIELD NOT IN ('CVEENTPFA','FECENTPFA','CVEENTIMP','IMPNITCIPFA','IMPNOMPFA','IMPDIRPFA','TOTPLAPFA','TOTFACPFA','TOTNCOPFA','CVEENTDES','ESTENTPFA','AUTDOSFAC','CODCTRPFA','FLIDOSFAC','LLADOSFAC')");
+                DataSet dSet = MySqlHelper.ExecuteDataset(CadenaConexion, CommandType.Text, "SHOW COLUMNS FROM TBLENTPFA WHERE FIELD NOT IN ('CVEENTPFA','FECENTPFA','CVEENTIMP','IMPNITCIPFA','IMPNOMPFA','IMPDIRPFA','TOTPLAPFA','TOTFACPFA','TOTNCOPFA','CVEENTDES','ESTENTPFA','AUTDOSFAC','CODCTRPFA','FLIDOSFAC','LLADOSFAC')");
                 return dSet.Tables[0];
             }
             catch
@@ -732,9 +728,8 @@ namespace GESDES.Datos.GesDesPD
         {
             try
             {
-                DataSet dSet = new DataSet();
                 // Same exclusion approach for TBLENTDES columns.
-                dSet = MySqlHelper.ExecuteDataset(CadenaConexion, CommandType.Text, "SHOW COLUMNS FROM TBLENTDES WHERE FIELD NOT IN ('CVEENTDES','CVEENTIMP','SELENTDES','CONGA1DES','CONGA2DES','CONGG1DES','CONGG2DES','ESTENTDES','UNIFACDES')");
+                DataSet dSet = MySqlHelper.ExecuteDataset(CadenaConexion, CommandType.Text, "SHOW COLUMNS FROM TBLENTDES WHERE FIELD NOT IN ('CVEENTDES','CVEENTIMP','SELENTDES','CONGA1DES','CONGA2DES','CONGG1DES','CONGG2DES','ESTENTDES','UNIFACDES')");
                 return dSet.Tables[0];
             }
             catch
@@ -782,7 +777,7 @@ namespace GESDES.Datos.GesDesPD
                 int valorconsis = 0;
                 if (valor == true) valorconsis = 1;
                 else valorconsis = 0;
-                int i = Convert.ToInt32(MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + valorconsis + " WHERE CVECONSIS='SOLCOMFAC'"));
+                int i = MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + valorconsis + " WHERE CVECONSIS='SOLCOMFAC'");
                 if (i <= 0)
                 {
                     MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "insert into TBLCONSIS set CVECONSIS='SOLCOMFAC',INTCONSIS = " + valorconsis);
@@ -812,7 +807,7 @@ namespace GESDES.Datos.GesDesPD
                 int valorconsis = 0;
                 if (valor == true) valorconsis = 1;
                 else valorconsis = 0;
-                int i = Convert.ToInt32(MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + valorconsis + " WHERE CVECONSIS='NUMAUTFAC'"));
+                int i = MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + valorconsis + " WHERE CVECONSIS='NUMAUTFAC'");
                 if (i <= 0)
                 {
                     MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "insert into TBLCONSIS set CVECONSIS='NUMAUTFAC',INTCONSIS = " + valorconsis);
@@ -830,7 +825,7 @@ namespace GESDES.Datos.GesDesPD
             {
                 // Writes the CORENTPFA counter directly, which sets where the next automatic
                 // invoice number continues from.
-                int i = Convert.ToInt32(MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + intValor + " WHERE CVECONSIS='CORENTPFA'"));
+                int i = MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "update TBLCONSIS set INTCONSIS = " + intValor + " WHERE CVECONSIS='CORENTPFA'");
                 if (i <= 0)
                 {
                     MySqlHelper.ExecuteNonQuery(CadenaConexion, CommandType.Text, "insert into TBLCONSIS set CVECONSIS='CORENTPFA',INTCONSIS = " + intValor);
