@@ -270,7 +270,7 @@ Public Class MBGlassButton
 
         Dim path As GraphicsPath = New GraphicsPath()
 
-        If CInt(radius(0)) > 0 Then
+        If radius(0) > 0 Then
 
             ' Top left corner
             path.AddArc(CSng(x), CSng(y), _
@@ -278,10 +278,10 @@ Public Class MBGlassButton
                             CSng(radius(0)), 180, 90)
 
             ' Roof line
-            path.AddLine(CSng(x + CInt(radius(0))), CSng(y), CSng(x + width - CInt(radius(1))), CSng(y))
+            path.AddLine(CSng(x + radius(0)), CSng(y), CSng(x + width - radius(1)), CSng(y))
 
             ' Top right corner
-            path.AddArc(CSng(x + width - CInt(radius(1))), CSng(y), _
+            path.AddArc(CSng(x + width - radius(1)), CSng(y), _
                             CSng(radius(1)), _
                             CSng(radius(1)), 270, 90)
 
@@ -292,21 +292,21 @@ Public Class MBGlassButton
 
         End If
 
-        If CInt(radius(2)) > 0 Then
+        If radius(2) > 0 Then
 
             ' Bottom right corner
-            path.AddArc(CSng(x + width - CInt(radius(2))), _
-                            CSng(y + height - CInt(radius(2))), _
+            path.AddArc(CSng(x + width - radius(2)), _
+                            CSng(y + height - radius(2)), _
                             CSng(radius(2)), _
                             CSng(radius(2)), 0, 90)
 
             ' Bottom line
-            path.AddLine(CSng(x + width - CInt(radius(2))), _
+            path.AddLine(CSng(x + width - radius(2)), _
                             CSng(y + height - 1), _
-                            CSng(x + CInt(radius(3))), CSng(y + height - 1))
+                            CSng(x + radius(3)), CSng(y + height - 1))
 
             ' Bottom left corner
-            path.AddArc(CSng(x), CSng(y + height - CInt(radius(3))), _
+            path.AddArc(CSng(x), CSng(y + height - radius(3)), _
                         CSng(radius(3)), _
                         CSng(radius(3)), 90, 90)
 
