@@ -14,7 +14,7 @@ namespace GDESPACHO.Common
             int read = 0;
 
             // Read may return fewer than 2048 bytes. Only 0 marks the end.
-            while ((read = input.Read(buffer, 0, 2048)) > 0)
+            while ((read = input.Read(buffer, 0, buffer.Length)) > 0)
             {
                 output.Write(buffer, 0, read);
             }
